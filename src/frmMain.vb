@@ -492,7 +492,7 @@ Public Class frmMain
         Dim LmU As Integer
         Dim sdresult As Integer = 0
         Dim hostIP As String = RemoteEndPoint.Address.ToString
-        Dim iIndex As Integer 'Used to determine if a sysname matches.
+        Dim iIndex As Integer = -1 'Used to determine if a sysname matches.
 
         Try
         ' Walks an SNMPv1 message byte by byte. udpReceived(1) is the message length byte: in
