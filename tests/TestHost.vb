@@ -95,7 +95,7 @@ Friend Module TestHost
                 rows.Add(String.Join(",", If(i < Panels.Length, Panels(i), New String(9) {})))
             Next
             File.WriteAllText(Path.Combine(ProgramFolder, "JallaLix.ini"), String.Join(",", rows) & Titles)
-            Device = StartDevice(DevicePort, Root & "1.0=2", Root & "2.0=6", Root & "4.0=1", Root & "5.0=1")
+            Device = StartDevice(DevicePort, Root & "1.0=2", Root & "2.0=6", Root & "5.0=1")
             AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() Device.Kill()
             Main = Global.prjControlPanel.My.MyProject.Forms.frmMain
             Main.Show()
@@ -105,6 +105,20 @@ Friend Module TestHost
     End Function
 
     ''' <summary>
+    ''' Clicks panel n's "Show CPn" button and returns the panel that it opens.
+    ''' </summary>
+    Public Function ShowPanel(ByVal n As Integer) As frmCP
+        CType(MainWindow().Controls("btnShowCP" & n), Button).PerformClick()
+        Pump(0.2)
+        Return PanelInfo(n - 1).ptPanel
+    End Function
+
+    ''' <summary>
+    ''' The lines that the stand-ins have printed, one for each value set.
+    ''' </summary>
+    Public ReadOnly DeviceLog As New BlockingCollection(Of String)
+
+    ''' <summary>
     ''' Starts the device stand-in under Mono, as the README starts it, and waits until it listens.
     ''' </summary>
     Public Function StartDevice(ByVal port As Integer, ByVal ParamArray values() As String) As Process
@@ -112,7 +126,10 @@ Friend Module TestHost
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
         Dim started As Process = Process.Start(info)
-        started.StandardOutput.ReadLine()
+        AddHandler started.OutputDataReceived, Sub(sender, e) If e.Data IsNot Nothing Then DeviceLog.Add(e.Data)
+        started.BeginOutputReadLine()
+        Dim line As String = Nothing
+        DeviceLog.TryTake(line, 10000)
         Return started
     End Function
 
