@@ -51,9 +51,7 @@ Friend Class frmOptionsEdit
             .Columns(7).SortMode = DataGridViewColumnSortMode.NotSortable
             ' Hidden columns 8 and 9 hold a panel's Top and Left; SaveOptions refreshes them from
             ' the live panel.
-            .Columns(8).Width = 0
             .Columns(8).Visible = False
-            .Columns(9).Width = 0
             .Columns(9).Visible = False
             .MultiSelect = False
             ' Grid row i mirrors Options row i, and the grid column k mirrors Options column k.
@@ -82,7 +80,7 @@ Friend Class frmOptionsEdit
         Edited = False
         Saved = False
     End Sub
-    Private Sub dgvOptions_CellValidated(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvOptions.CellValidated
+    Private Sub dgvOptions_CellValidated(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvOptions.CellValidated, dgvOptions.CellEndEdit
         Dim i As Short
         i = 0
         ' Nothing becomes "", so later ToString and Len calls on this cell see a string.
