@@ -194,7 +194,7 @@ Friend Class frmOptionsEdit
                 Dim Offset As Integer
                 Offset = 0
                 With dgvOptions
-                    .Rows.Item(hti.RowIndex).Cells(hti.ColumnIndex).Selected = True
+                    .CurrentCell = .Rows.Item(hti.RowIndex).Cells(hti.ColumnIndex)
                 End With
                 With DlgMib
                     .Title = "Select MIB"
@@ -411,7 +411,7 @@ Friend Class frmOptionsEdit
                 Selected = hti.RowIndex
                 ' OptionsIndex reports the selected cell's row, so this row is selected before the
                 ' dialog opens.
-                dgvOptions.Item(hti.ColumnIndex, Selected).Selected = True
+                dgvOptions.CurrentCell = dgvOptions.Item(hti.ColumnIndex, Selected)
                 i = frmRowNames.ShowDialog
                 ' Writing the count into column 2 below also raises CellValueChanged.
                 If i = DialogResult.Yes Then Edited = True
