@@ -135,12 +135,15 @@ Friend Module TestHost
 
     ''' <summary>
     ''' Runs body while a timer answers the modal dialogs that it opens: each new one's caption and
-    ''' text go into the returned list, and the next of answers is applied to it.
+    ''' text go into the returned list, and the next of answers is applied to it. Each call has its
+    ''' own timer, so an answer can open and answer dialogs of its own. A dialog left without an
+    ''' answer, or after an answer failed, is dismissed, and the failure is thrown at the end.
     ''' </summary>
     Public Function Answering(ByVal body As Action, ByVal ParamArray answers() As Action(Of Form)) As List(Of String)
         Dim messages As New List(Of String)
-        Dim handled As New List(Of Form)
+        Dim handled As New List(Of Form)(Application.OpenForms.Cast(Of Form)())
         Dim pending As New Queue(Of Action(Of Form))(answers)
+        Dim failure As Exception = Nothing
         Using watch As New Windows.Forms.Timer()
             watch.Interval = 50
             AddHandler watch.Tick, Sub()
@@ -149,7 +152,12 @@ Friend Module TestHost
                                                handled.Add(open)
                                                Dim text As Reflection.FieldInfo = open.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                                                messages.Add(open.Text & ": " & If(text Is Nothing, "", CStr(text.GetValue(open))))
-                                               If pending.Count > 0 Then pending.Dequeue()(open)
+                                               Try
+                                                   If failure IsNot Nothing Or pending.Count = 0 Then Dismiss(open) Else pending.Dequeue()(open)
+                                               Catch ex As Exception
+                                                   failure = ex
+                                                   Dismiss(open)
+                                               End Try
                                            End If
                                        Next
                                    End Sub
@@ -157,8 +165,21 @@ Friend Module TestHost
             body()
             watch.Stop()
         End Using
+        If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
         Return messages
     End Function
+
+    ''' <summary>
+    ''' Closes a dialog: a message box by its Yes or OK button, a form by Close, dismissing what
+    ''' that opens in turn.
+    ''' </summary>
+    Public Sub Dismiss(ByVal dialog As Form)
+        If Not dialog.Visible Then Return
+        Dim button As Button = If(FindButton(dialog, "Yes"), FindButton(dialog, "OK"))
+        Answering(Sub()
+                      If button IsNot Nothing Then button.PerformClick() Else dialog.Close()
+                  End Sub)
+    End Sub
 
     ''' <summary>
     ''' An answer that presses the dialog's button with this text.
