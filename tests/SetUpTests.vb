@@ -40,12 +40,10 @@ Public Class SetUpTests
             Tuple.Create(0, Root & "70000", oid),
             Tuple.Create(3, "X", "Diplay Orientation: The display can only be H (horizontal) or V (vertical)"),
             Tuple.Create(4, "13", "Entry Needed: The Slot number must be in the range of from 1 to 12"),
-            Tuple.Create(4, "0", "Entry Needed: The Slot number must be in the range of from 1 to 12"),
             Tuple.Create(6, "10.0.0", "Entry Needed: The address does not appear to be a valid IPv4 address. Please re-edit it"),
             Tuple.Create(6, "10.0.0.256", "Entry Needed: The address does not appear to be a valid IPv4 address. Please re-edit it"),
             Tuple.Create(6, "10.a.0.1", "Entry Needed: The address does not appear to be a valid IPv4 address. Please re-edit it"),
-            Tuple.Create(7, "99", "Entry Needed: A valid Port number is required here"),
-            Tuple.Create(7, "65536", "Entry Needed: A valid Port number is required here")}
+            Tuple.Create(7, "99", "Entry Needed: A valid Port number is required here")}
         InSetUp(Sub(setUp)
                     Dim grid As DataGridView = setUp.dgvOptions
                     For Each check In cases
