@@ -63,7 +63,7 @@ Public Class DeviceTests
         OnUi(Sub()
                  Dim main As frmMain = MainWindow()
                  ShowPanel(3).ListBox1.SelectedIndex = 1
-                 Assert.True(WaitFor(Function() iStats(2, 1) = 1))
+                 Assert.True(WaitFor(Function() iStats(2, noSuchName) = 1))
                  Assert.True(WaitFor(Function() main.Label2.Text = "1"))
                  Assert.Equal(0, Results(2))
              End Sub)

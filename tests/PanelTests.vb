@@ -31,17 +31,16 @@ Public Class PanelTests
         OnUi(Sub()
                  Dim main As frmMain = MainWindow()
                  Dim menu As ContextMenu = main.notifyIcon1.ContextMenu
-                 Dim hidden As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
                  Dim shown As Boolean = False
                  ' The menu runs its own loop while it is shown; the entry is picked from inside it.
                  AddHandler menu.Popup, Sub()
                                             shown = True
                                             main.BeginInvoke(Sub()
                                                                  menu.MenuItems(4).PerformClick()
-                                                                 GetType(ContextMenu).GetMethod("Hide", hidden).Invoke(menu, Nothing)
+                                                                 CallProtected(menu, "Hide")
                                                              End Sub)
                                         End Sub
-                 GetType(NotifyIcon).GetMethod("OnClick", hidden).Invoke(main.notifyIcon1, {EventArgs.Empty})
+                 CallProtected(main.notifyIcon1, "OnClick", EventArgs.Empty)
                  Assert.True(shown)
                  Dim tray As frmCP = PanelInfo(4).ptPanel
                  Assert.NotNull(tray)

@@ -87,7 +87,7 @@ Public Class SetUpTests
                                   Next
                                   Enter(titles, 1, 1, "Deux")
                                   titles.Rows(2).Selected = True
-                                  GetType(DataGridView).GetMethod("ProcessDeleteKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(titles, {Keys.Delete})
+                                  CallProtected(titles, "ProcessDeleteKey", Keys.Delete)
                                   names.mnuSave.PerformClick()
                               End Sub)
                     Assert.Equal({"One", "Deux"}, RowTitles(Row))
@@ -135,14 +135,14 @@ Public Class SetUpTests
                                       "1.3.6.1.4.1.16557.3.1.3 upTicks Time Read Time since start."},
                                       list.Items.Cast(Of ListViewItem)().Select(Function(item) String.Join(" ", item.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Skip(1).Select(Function(cell) cell.Text))))
                                   Dim syntax As Rectangle = list.Items(1).SubItems(3).Bounds
-                                  Raise(list, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, syntax.X + 5, syntax.Y + 5, 0))
+                                  CallProtected(list, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, syntax.X + 5, syntax.Y + 5, 0))
                                   Dim menu As ContextMenuStrip = CType(dialog, frmShowMibs2).cmsEnum
                                   Assert.Equal({"off(1)", "dim(2)", "bright(3)"}, menu.Items.Cast(Of ToolStripItem)().Select(Function(item) item.Text))
                                   menu.Close()
                                   For Each picked As Integer In {3, 2}
                                       list.SelectedIndices.Clear()
                                       list.Items(picked).Selected = True
-                                      Raise(list, "OnDoubleClick", EventArgs.Empty)
+                                      CallProtected(list, "OnDoubleClick", EventArgs.Empty)
                                       Assert.Equal(If(picked = 3, DialogResult.None, DialogResult.OK), dialog.DialogResult)
                                   Next
                               End Sub)
@@ -186,14 +186,7 @@ Public Class SetUpTests
     ''' </summary>
     Private Sub RightClick(ByVal grid As DataGridView, ByVal column As Integer)
         Dim cell As Rectangle = grid.GetCellDisplayRectangle(column, Row, True)
-        Raise(grid, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, cell.X + 5, cell.Y + 5, 0))
-    End Sub
-
-    ''' <summary>
-    ''' Raises a control's mouse event as the window system does.
-    ''' </summary>
-    Private Sub Raise(ByVal target As Control, ByVal method As String, ByVal e As EventArgs)
-        target.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(target, {e})
+        CallProtected(grid, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, cell.X + 5, cell.Y + 5, 0))
     End Sub
 
     Private Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)

@@ -182,6 +182,15 @@ Friend Module TestHost
     End Sub
 
     ''' <summary>
+    ''' Calls a method that the window system or the framework calls, such as a control's OnClick,
+    ''' where a test has no public way in.
+    ''' </summary>
+    Public Sub CallProtected(ByVal target As Object, ByVal method As String, ByVal ParamArray arguments() As Object)
+        Dim types() As Type = arguments.Select(Function(argument) argument.GetType()).ToArray()
+        target.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, types, Nothing).Invoke(target, arguments)
+    End Sub
+
+    ''' <summary>
     ''' An answer that presses the dialog's button with this text.
     ''' </summary>
     Public Function Press(ByVal caption As String) As Action(Of Form)
