@@ -402,6 +402,9 @@ Friend Class frmOptionsEdit
                         .Rows.Item(hti.RowIndex).Cells(1).Selected = True
                         .Rows.Item(hti.RowIndex).Cells(1).Value = MibData(MibItem).mtsName
                     End With
+                    ' The row gets the defaults of a typed Object ID; Mono raises CellValidated
+                    ' only when an edit is committed, not for a value set here.
+                    dgvOptions_CellValidated(dgvOptions, New DataGridViewCellEventArgs(0, hti.RowIndex))
                 End If
                 ' Disposing the default instance makes the next right click open a fresh dialog.
                 My.Forms.frmShowMibs2.Dispose()

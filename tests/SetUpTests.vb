@@ -105,7 +105,8 @@ Public Class SetUpTests
     End Sub
 
     <Fact>
-    Public Sub TheMibBrowserListsTheFileAndPutsAPickedSettableEntryIntoTheRow()
+    Public Sub TheMibBrowserListsTheFileAndAPickedSettableEntryIsSavedWithTheRowDefaults()
+        RowTitles(Row) = {"Off", "On"}
         Dim mibs As String = Path.Combine(ProgramFolder, "Mibs")
         Directory.CreateDirectory(mibs)
         File.WriteAllText(Path.Combine(mibs, "panels.my"), String.Join(vbCrLf, {
@@ -146,12 +147,20 @@ Public Class SetUpTests
                                       Assert.Equal(If(picked = 3, DialogResult.None, DialogResult.OK), dialog.DialogResult)
                                   Next
                               End Sub)
-                    Assert.Equal(Root & "2", CStr(grid(0, Row).Value))
-                    Assert.Equal("modeNumber", CStr(grid(1, Row).Value))
-                    Answering(Sub() setUp.mnuDelete.PerformClick(), Press("Yes"))
-                    Assert.Equal("", CStr(grid(0, Row).Value))
-                    Assert.Equal(Root & "1", CStr(grid(0, 0).Value))
+                    Enter(grid, 4, "4")
+                    Enter(grid, 6, "127.0.0.1")
+                    Assert.Empty(Answering(Sub() setUp.mnuSave.PerformClick()))
+                    Assert.False(setUp.Visible)
                 End Sub)
+        Dim saved() As String = Split(Split(File.ReadAllText(Path.Combine(ProgramFolder, "JallaLix.ini")), "/")(0), ",")
+        Assert.Equal(Root & "2,modeNumber,2,V,4,public,127.0.0.1,161,20,20", String.Join(",", saved.Skip(10 * Row).Take(10)))
+        InSetUp(Sub(setUp)
+                    setUp.dgvOptions.CurrentCell = setUp.dgvOptions(0, Row)
+                    Answering(Sub() setUp.mnuDelete.PerformClick(), Press("Yes"))
+                    setUp.mnuSave.PerformClick()
+                End Sub)
+        Assert.Equal("", Options(Row, 0))
+        Assert.Equal(Root & "1", Options(0, 0))
     End Sub
 
     ''' <summary>
