@@ -81,6 +81,7 @@ Public Class DeviceTests
                  Send("127.0.0.1", Reply("6@public", {2, 1, 2}))
                  Send("127.0.0.2", Reply("5@public", {2, 1, 2}))
                  Send("127.0.0.1", Reply("5@public", {5, 0}))
+                 Send("127.0.0.1", Reply("5@public", {2, 1, 2}, 6))
                  Pump(0.5)
                  Assert.Equal(1, Results(4))
                  Assert.Equal(failed, iStats(0, failures))
@@ -96,10 +97,11 @@ Public Class DeviceTests
     End Sub
 
     ''' <summary>
-    ''' A GetResponse for panel 5's OID, 1.3.6.1.4.1.16557.3.1.5.0, carrying the value's bytes.
+    ''' A GetResponse for the OID 1.3.6.1.4.1.16557.3.1.arc.0, by default panel 5's, carrying the
+    ''' value's bytes.
     ''' </summary>
-    Private Function Reply(ByVal community As String, ByVal value() As Byte) As Byte()
-        Dim oid() As Byte = {6, 12, &H2B, 6, 1, 4, 1, &H81, &H81, &H2D, 3, 1, 5, 0}
+    Private Function Reply(ByVal community As String, ByVal value() As Byte, Optional ByVal arc As Byte = 5) As Byte()
+        Dim oid() As Byte = {6, 12, &H2B, 6, 1, 4, 1, &H81, &H81, &H2D, 3, 1, arc, 0}
         Dim varbinds() As Byte = Tlv(&H30, Tlv(&H30, oid.Concat(value).ToArray()))
         Dim pdu() As Byte = Tlv(&HA2, New Byte() {2, 1, 1, 2, 1, 0, 2, 1, 0}.Concat(varbinds).ToArray())
         Return Tlv(&H30, New Byte() {2, 1, 0}.Concat(Tlv(4, Text.Encoding.ASCII.GetBytes(community))).Concat(pdu).ToArray())

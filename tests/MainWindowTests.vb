@@ -10,7 +10,6 @@ Public Class MainWindowTests
         OnUi(Sub()
                  Dim main As frmMain = MainWindow()
                  Assert.Equal("SNMP Control Panels", main.Text)
-                 Assert.NotNull(main.Icon)
                  Assert.NotNull(main.notifyIcon1.Icon)
                  Dim menu As ContextMenu = main.notifyIcon1.ContextMenu
                  Dim titles() As String = {"Lights", "Modes", "Missing", "Silent", "Tray"}

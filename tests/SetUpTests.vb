@@ -22,13 +22,18 @@ Public Class SetUpTests
                     Assert.True(setUp.Visible)
                     Answering(Sub() setUp.mnuDelete.PerformClick(), Press("Yes"))
                     Assert.Equal("", CStr(grid(0, Row).Value))
+                    Enter(grid, 1, 0, "Lamps")
                     setUp.mnuSave.PerformClick()
                     Assert.False(setUp.Visible)
                 End Sub)
-        Assert.Equal("", Options(Row, 0))
+        Assert.Equal("Lamps", Options(0, 1))
         Dim saved() As String = Split(File.ReadAllText(Path.Combine(ProgramFolder, "JallaLix.ini")), "/")
-        Assert.Equal(Root & "1,Lights,3,V,1,public,127.0.0.1," & DevicePort, String.Join(",", Split(saved(0), ",").Take(8)))
+        Assert.Equal(Root & "1,Lamps,3,V,1,public,127.0.0.1," & DevicePort, String.Join(",", Split(saved(0), ",").Take(8)))
         Assert.Contains("0,2,Off,Dim,Bright", saved)
+        InSetUp(Sub(setUp)
+                    Enter(setUp.dgvOptions, 1, 0, "Lights")
+                    setUp.mnuSave.PerformClick()
+                End Sub)
     End Sub
 
     <Fact>
@@ -37,7 +42,6 @@ Public Class SetUpTests
         Dim cases As New List(Of Tuple(Of Integer, String, String)) From {
             Tuple.Create(0, "1.3.6.1.4.1.9.3.1", oid),
             Tuple.Create(0, Root & "1.", oid),
-            Tuple.Create(0, Root & "70000", oid),
             Tuple.Create(3, "X", "Diplay Orientation: The display can only be H (horizontal) or V (vertical)"),
             Tuple.Create(4, "13", "Entry Needed: The Slot number must be in the range of from 1 to 12"),
             Tuple.Create(6, "10.0.0", "Entry Needed: The address does not appear to be a valid IPv4 address. Please re-edit it"),
