@@ -15,10 +15,12 @@ Public Class frmCP
         AddHandler Me.ListBox1.MeasureItem, AddressOf Me.MeasureItemHandler
 
         ' Me.Tag must hold an integer that indexes RowTitles, Options, Results and SendValue. It
-        ' has to be set before the form loads.
-        For i = 0 To UBound(RowTitles(CInt(Me.Tag)))
-            Me.ListBox1.Items.Add(RowTitles(CInt(Me.Tag))(i))
-        Next i
+        ' has to be set before the form loads. A panel without titles (Nothing) gets no rows.
+        If Not IsNothing(RowTitles(CInt(Me.Tag))) Then
+            For i = 0 To UBound(RowTitles(CInt(Me.Tag)))
+                Me.ListBox1.Items.Add(RowTitles(CInt(Me.Tag))(i))
+            Next i
+        End If
 
 
         'This Sets up the box
@@ -50,6 +52,8 @@ Public Class frmCP
         Dim c As Drawing.Color
         Dim b As Brush
         Dim yelpen As Pen
+        Dim TextFont As Font
+        Dim TextBrush As Brush
 
         c = Color.White
 
@@ -69,7 +73,9 @@ Public Class frmCP
         e.Graphics.FillRectangle(b, e.Bounds.Left + 2, e.Bounds.Top + 2, e.Bounds.Width - 4, e.Bounds.Height - 4)
 
         'Draw text
-        e.Graphics.DrawString(RowTitles(CInt(Me.Tag))(e.Index), New Font(System.Drawing.FontFamily.GenericSansSerif, 10, FontStyle.Bold), New SolidBrush(Color.CornflowerBlue), e.Bounds.Left + 8, e.Bounds.Top + 8)
+        TextFont = New Font(System.Drawing.FontFamily.GenericSansSerif, 10, FontStyle.Bold)
+        TextBrush = New SolidBrush(Color.CornflowerBlue)
+        e.Graphics.DrawString(RowTitles(CInt(Me.Tag))(e.Index), TextFont, TextBrush, e.Bounds.Left + 8, e.Bounds.Top + 8)
         'Draw Corners
         e.Graphics.DrawArc(yelpen, e.Bounds.Left + 2, e.Bounds.Top + 2, 10, 10, 180, 90)  'Top Left
         e.Graphics.DrawArc(yelpen, e.Bounds.Right - 12, e.Bounds.Top + 2, 10, 10, 270, 90) 'Top Right
@@ -86,6 +92,8 @@ Public Class frmCP
         b = Nothing
         yelpen.Dispose()
         yelpen = Nothing
+        TextFont.Dispose()
+        TextBrush.Dispose()
 
     End Sub
 

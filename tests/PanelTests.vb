@@ -17,6 +17,22 @@ Public Class PanelTests
     End Sub
 
     <Fact>
+    Public Sub APanelWithoutRowTitlesOpensWithNoRows()
+        Dim titles() As String = RowTitles(3)
+        RowTitles(3) = Nothing
+        Try
+            OnUi(Sub()
+                     If PanelInfo(3).ptPanel IsNot Nothing Then PanelInfo(3).ptPanel.Close()
+                     Dim silent As frmCP = ShowPanel(4)
+                     Assert.Empty(silent.ListBox1.Items)
+                     silent.Close()
+                 End Sub)
+        Finally
+            RowTitles(3) = titles
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub MoreThanFiveRowsWithHGiveColumnsOfFive()
         OnUi(Sub()
                  Dim modes As frmCP = ShowPanel(2)
