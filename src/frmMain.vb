@@ -471,9 +471,13 @@ Public Class frmMain
         Dim d As New CallUdp_DataArrival(AddressOf Udp_DataArrival)
         Try
             ' EndReceive sets RemoteEndPoint to the sender, which matching uses. If the client was
-            ' disposed, udpReceived keeps its previous contents.
+            ' disposed, udpReceived keeps its previous contents. A socket error, such as an ICMP
+            ' unreachable from an offline device, leaves nothing to read, and Udp_DataArrival only
+            ' re-arms the receive.
             udpReceived = MyUDPClient.EndReceive(Result, RemoteEndPoint)
         Catch ex As ObjectDisposedException
+        Catch ex As SocketException
+            udpReceived = Nothing
         End Try
         'Invoke is Used here rather than BeginInvoke as there is no reason to 
         'Allow the rest of this function to proceed until the Form has been invoked
@@ -515,7 +519,7 @@ Public Class frmMain
                         'Handles the difference between ASCII numerals and ASCII letters
                         'Called at the 03 index of newPacket and loads the value of ASCII <index>
                         Select Case udpReceived(sysBufIndex + 1)
-                            Case &H31 To &H39 '49 To 57
+                            Case &H30 To &H39 '48 To 57
                                 sBufHost = CType(Chr(udpReceived(sysBufIndex + 1)), String)
                             Case &H41, &H61 '"A", "a"
                                 sBufHost = "10"

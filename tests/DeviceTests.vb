@@ -45,16 +45,26 @@ Public Class DeviceTests
     End Sub
 
     <Fact>
-    Public Sub FiveUnansweredPollsAfterAReplyCountOneFailure()
+    Public Sub FiveUnansweredPollsAfterAReplyCountOneFailureAndAnUnreachableDeviceStopsNoReception()
         OnUi(Sub()
                  Dim device As Process = StartDevice(DevicePort + 1, Root & "4.0=1")
                  ShowPanel(4)
                  Assert.True(WaitFor(Function() iStats(3, packetsReceived) > 0))
+                 ' IP_RECVERR makes Linux report the ICMP port unreachable of each poll to the
+                 ' pending receive, as Windows does for every UDP socket.
+                 Dim socket As Socket = CType(GetType(frmMain).GetField("MyUDPClient", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(MainWindow()), UdpClient).Client
+                 Dim recvErr As Integer = 1
+                 setsockopt(CInt(socket.Handle), 0, 11, recvErr, 4)
                  device.Kill()
                  Assert.True(WaitFor(Function() iStats(3, failures) = 1))
                  Assert.Equal(0, Results(3))
                  Pump(6)
                  Assert.Equal(1, iStats(3, failures))
+                 device = StartDevice(DevicePort + 1, Root & "4.0=2")
+                 Assert.True(WaitFor(Function() Results(3) = 2))
+                 recvErr = 0
+                 setsockopt(CInt(socket.Handle), 0, 11, recvErr, 4)
+                 device.Kill()
              End Sub)
     End Sub
 
@@ -87,8 +97,17 @@ Public Class DeviceTests
                  Assert.Equal(failed, iStats(0, failures))
                  Send("127.0.0.1", Reply("5@public", {2, 1, 2}))
                  Assert.True(WaitFor(Function() Results(4) = 2))
+                 ' Slot 0 goes out as the character "0".
+                 Options(4, 4) = "0"
+                 Send("127.0.0.1", Reply("0@public", {2, 1, 3}))
+                 Assert.True(WaitFor(Function() Results(4) = 3))
+                 Options(4, 4) = "5"
              End Sub)
     End Sub
+
+    <Runtime.InteropServices.DllImport("libc")>
+    Private Shared Function setsockopt(ByVal socket As Integer, ByVal level As Integer, ByVal name As Integer, ByRef value As Integer, ByVal length As Integer) As Integer
+    End Function
 
     Private Sub Send(ByVal from As String, ByVal packet() As Byte)
         Using client As New UdpClient(New IPEndPoint(IPAddress.Parse(from), 0))
