@@ -57,8 +57,8 @@ Module GlobalThings
     End Structure
 
     Public Structure MibPosType
-        Public otiStart As Short                                ' index to start of row
-        Public otiFinish As Short                               ' index to end of row
+        Public otiStart As Integer                              ' index to start of row
+        Public otiFinish As Integer                             ' index to end of row
     End Structure
 
     Public Structure PanelType

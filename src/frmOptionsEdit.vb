@@ -175,13 +175,13 @@ Friend Class frmOptionsEdit
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Dim hti As System.Windows.Forms.DataGridView.HitTestInfo = dgvOptions.HitTest(e.X, e.Y)
             If hti.ColumnIndex = 0 Then
-                Dim i As Short
-                Dim j As Short
+                Dim i As Integer
+                Dim j As Integer
                 Dim k As Short
-                Dim Flag As Short
-                Dim Start As Short
-                Dim Finish As Short
-                Dim Last As Short
+                Dim Flag As Integer
+                Dim Start As Integer
+                Dim Finish As Integer
+                Dim Last As Integer
                 Dim MibLine As Short
                 Dim MibTest As Short
                 Dim DlgMib As New OpenFileDialog
@@ -230,7 +230,7 @@ Friend Class frmOptionsEdit
 
                 i = 0
                 j = 0
-                ' Index 0 is unused, so up to 200 OBJECT entries fit.
+                ' Index 0 is unused; the scan below makes room as it finds more OBJECT entries.
                 ReDim MibPos(200)
                 MIBout = Replace(MIBout, ChrW(9), " ")
                 ReDim MibChar(MIBout.Length - 1)
@@ -242,7 +242,7 @@ Friend Class frmOptionsEdit
                 For i = 0 To MIBout.Length - 1
                     If Not (Flag = 10 And MIBout(i) = " ") Then
                         MibChar(j) = MIBout(i)
-                        j = CShort(j + 1)
+                        j = j + 1
                         Flag = Asc(MIBout(i))
                     End If
                 Next i
@@ -262,9 +262,10 @@ Friend Class frmOptionsEdit
                 MibLine = 0
                 ' Each " OBJECT" match starts an entry. The scan back over characters above code
                 ' 33 finds the start of the name before it, and the entry runs to the next blank
-                ' line.
+                ' line, or to the end of the file when no blank line follows.
                 Do While InStr(Flag + 1, MIBout, " OBJECT", 0) <> 0
                     MibLine += 1
+                    If MibLine > UBound(MibPos) Then ReDim Preserve MibPos(2 * MibLine)
                     Flag = InStr(Flag + 1, MIBout, " OBJECT", vbBinaryCompare)
                     Last = Flag - 1
                     Do While Asc(Mid(MIBout, Last, 1)) > 33
@@ -273,6 +274,7 @@ Friend Class frmOptionsEdit
                     Last += 1
                     MibPos(MibLine).otiStart = Last
                     Flag = InStr(Last, MIBout, vbCrLf & vbCrLf, vbBinaryCompare)
+                    If Flag = 0 Then Flag = Len(MIBout) + 1
                     MibPos(MibLine).otiFinish = Flag
                 Loop
                 ReDim Preserve MibData(MibLine + Offset)
@@ -370,12 +372,12 @@ Friend Class frmOptionsEdit
                                 MibData(j).mtsDescription = Mid(MibEntry, Flag + 1, Last - (Flag + 1))
                             End If
                             If MibData(j).mtiSyntax = 2 Then
-                                Flag = InStr(1, MibEntry, "INTEGER")
+                                Flag = InStr(1, MibEntry, "INTEGER", CompareMethod.Text)
                                 Last = InStr(Flag, MibEntry, "ACCESS")
-                                ' An INTEGER with "{" before ACCESS is enumerated. The text
-                                ' between the entry's first braces is kept, for example " up(1),
-                                ' down(2) ".
-                                If InStr(1, Mid(MibEntry, CType(Flag, Integer), CType(Last - Flag, Integer)), "{") <> 0 Then
+                                ' An INTEGER with "{" before ACCESS is enumerated; without ACCESS
+                                ' after it, it is not. The text between the entry's first braces
+                                ' is kept, for example " up(1), down(2) ".
+                                If Last > Flag AndAlso InStr(1, Mid(MibEntry, CType(Flag, Integer), CType(Last - Flag, Integer)), "{") <> 0 Then
                                     .mtiSyntax = 16
                                     Flag = InStr(1, MibEntry, "{")
                                     Last = InStr(1, MibEntry, "}")

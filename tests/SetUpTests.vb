@@ -125,12 +125,7 @@ Public Class SetUpTests
             "    DESCRIPTION", "        ""Time since start.""", "    ::= { panels 3 }", "", "END", ""}))
         InSetUp(Sub(setUp)
                     Dim grid As DataGridView = setUp.dgvOptions
-                    Answering(Sub() RightClick(grid, 0),
-                              Sub(files As Form)
-                                  Dim name As ComboBox = AllControls(files).OfType(Of ComboBox)().First(Function(box) box.DropDownStyle = ComboBoxStyle.DropDown)
-                                  name.Text = Path.Combine(mibs, "panels.my")
-                                  Press("Open")(files)
-                              End Sub,
+                    Answering(Sub() RightClick(grid, 0), ChooseFile(Path.Combine(mibs, "panels.my")),
                               Sub(dialog As Form)
                                   Dim list As ListView = CType(dialog, frmShowMibs2).lvwMibs
                                   Assert.Equal({
@@ -166,6 +161,40 @@ Public Class SetUpTests
         Assert.Equal("", Options(Row, 0))
         Assert.Equal(Root & "1", Options(0, 0))
     End Sub
+
+    <Fact>
+    Public Sub TheMibBrowserReadsAFileOver32KbWithMoreThan200EntriesAndInteger32()
+        Dim lines As New List(Of String) From {"BIG-MIB DEFINITIONS ::= BEGIN", "", "panels OBJECT IDENTIFIER ::= { fenrovioProducts 1 }", "",
+            "panelGroup OBJECT-GROUP", "    OBJECTS { count1 }", "    STATUS current", "    DESCRIPTION", "        ""The integer objects.""", "    ::= { panels 300 }", ""}
+        For n As Integer = 1 To 250
+            lines.AddRange({"count" & n & " OBJECT-TYPE", "    SYNTAX Integer32", "    MAX-ACCESS read-write", "    STATUS current",
+                            "    DESCRIPTION", "        ""Count " & n & ", one of the panel counters.""", "    ::= { panels " & n & " }", ""})
+        Next
+        Dim mib As String = Path.Combine(ProgramFolder, "big.my")
+        File.WriteAllText(mib, String.Join(vbCrLf, lines) & "END" & vbCrLf)
+        Assert.True(New FileInfo(mib).Length > 32768)
+        Dim listed As List(Of String) = Nothing
+        InSetUp(Sub(setUp)
+                    Answering(Sub() RightClick(setUp.dgvOptions, 0), ChooseFile(mib),
+                              Sub(dialog As Form)
+                                  listed = CType(dialog, frmShowMibs2).lvwMibs.Items.Cast(Of ListViewItem)().Select(Function(item) String.Join(" ", item.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Skip(1).Take(4).Select(Function(cell) cell.Text))).ToList()
+                                  dialog.Close()
+                              End Sub)
+                End Sub)
+        Assert.Equal(252, listed.Count)
+        Assert.Equal("1.3.6.1.4.1.16557.3.1.250 count250 Integer Both", listed(251))
+    End Sub
+
+    ''' <summary>
+    ''' An answer to the Select MIB dialog that opens this file.
+    ''' </summary>
+    Private Function ChooseFile(ByVal mib As String) As Action(Of Form)
+        Return Sub(files As Form)
+                   Dim name As ComboBox = AllControls(files).OfType(Of ComboBox)().First(Function(box) box.DropDownStyle = ComboBoxStyle.DropDown)
+                   name.Text = mib
+                   Press("Open")(files)
+               End Sub
+    End Function
 
     ''' <summary>
     ''' Opens Set Up from the main window's menu and runs body while it is shown; then closes it,
