@@ -94,7 +94,10 @@ Public Class frmRowNames
     End Sub
 
     Private Sub dgvRowNames_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles dgvRowNames.RowsRemoved
-        ' rows have been removed
+        ' rows have been removed; the rows left are numbered again from 1
+        For r As Integer = 0 To Me.dgvRowNames.Rows.Count - 2
+            Me.dgvRowNames(0, r).Value = CStr(r + 1)
+        Next
         Edited = True
     End Sub
 
