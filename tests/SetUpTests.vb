@@ -133,7 +133,7 @@ Public Class SetUpTests
                                       "1.3.6.1.4.1.16557.3.1.1 lightLevel Enum Both The light level.",
                                       "1.3.6.1.4.1.16557.3.1.2 modeNumber Integer Both The mode.",
                                       "1.3.6.1.4.1.16557.3.1.3 upTicks Time Read Time since start."},
-                                      list.Items.Cast(Of ListViewItem)().Select(Function(item) String.Join(" ", item.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Skip(1).Select(Function(cell) cell.Text))))
+                                      Listed(list))
                                   Dim syntax As Rectangle = list.Items(1).SubItems(3).Bounds
                                   CallProtected(list, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, syntax.X + 5, syntax.Y + 5, 0))
                                   Dim menu As ContextMenuStrip = CType(dialog, frmShowMibs2).cmsEnum
@@ -173,17 +173,24 @@ Public Class SetUpTests
         Dim mib As String = Path.Combine(ProgramFolder, "big.my")
         File.WriteAllText(mib, String.Join(vbCrLf, lines) & "END" & vbCrLf)
         Assert.True(New FileInfo(mib).Length > 32768)
-        Dim listed As List(Of String) = Nothing
+        Dim entries As List(Of String) = Nothing
         InSetUp(Sub(setUp)
                     Answering(Sub() RightClick(setUp.dgvOptions, 0), ChooseFile(mib),
                               Sub(dialog As Form)
-                                  listed = CType(dialog, frmShowMibs2).lvwMibs.Items.Cast(Of ListViewItem)().Select(Function(item) String.Join(" ", item.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Skip(1).Take(4).Select(Function(cell) cell.Text))).ToList()
+                                  entries = Listed(CType(dialog, frmShowMibs2).lvwMibs)
                                   dialog.Close()
                               End Sub)
                 End Sub)
-        Assert.Equal(252, listed.Count)
-        Assert.Equal("1.3.6.1.4.1.16557.3.1.250 count250 Integer Both", listed(251))
+        Assert.Equal(252, entries.Count)
+        Assert.Equal("1.3.6.1.4.1.16557.3.1.250 count250 Integer Both Count 250, one of the panel counters.", entries(251))
     End Sub
+
+    ''' <summary>
+    ''' The MIB browser's entries, each as its OID, name, syntax, access and description.
+    ''' </summary>
+    Private Function Listed(ByVal list As ListView) As List(Of String)
+        Return list.Items.Cast(Of ListViewItem)().Select(Function(item) String.Join(" ", item.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Skip(1).Select(Function(cell) cell.Text))).ToList()
+    End Function
 
     ''' <summary>
     ''' An answer to the Select MIB dialog that opens this file.
