@@ -84,7 +84,7 @@ Module GlobalThings
     Public Const onlyRead = 3
     Public Const genErr = 4
 
-    ' Numbers are offset for aPktStats... not real MIB addresses
+    ' Numbers are offsets into iStats... not real MIB addresses
     Public Const packetsSent = 5
     Public Const packetsReceived = 6
     Public Const operations = 7

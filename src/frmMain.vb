@@ -272,7 +272,7 @@ Public Class frmMain
             If SendValue(i) > 0 And SendValue(i) <> Results(i) Then
                 If IsNothing(PanelInfo(i).ptPanel) = False Then
                     If PanelInfo(i).ptPanel.IsDisposed = False Then
-                        SendPacket(163, i)
+                        SendPacket(lrSet, i)
                         SendValue(i) = 0
                         ' Moves the poll below to the panel after the one just set.
                         PanelCounter = i + 1
@@ -283,29 +283,29 @@ Public Class frmMain
 
         If IsNothing(PanelInfo(PanelCounter).ptPanel) = False Then
             If PanelInfo(PanelCounter).ptPanel.IsDisposed = False Then
-                SendPacket(160, PanelCounter)
+                SendPacket(lrGet, PanelCounter)
                 ' Counts down per poll and is reset to 5 by each reply, so a failure is counted
                 ' once when it reaches 0 and not again until a reply arrives.
                 If ReceiveTimeout(PanelCounter) > 0 Then
                     ReceiveTimeout(PanelCounter) -= 1
                     If ReceiveTimeout(PanelCounter) = 0 Then
                         Results(PanelCounter) = 0
-                        iStats(PanelCounter, 8) = (iStats(PanelCounter, 8) + 1) Mod &H100000000
+                        iStats(PanelCounter, failures) = (iStats(PanelCounter, failures) + 1) Mod &H100000000
                     End If
                 End If
             End If
         End If
         ' Shows the panel last opened: Label1 to Label5 are error counts, Label6 to Label9 sent,
         ' received, sets and failures.
-        Label1.Text = CStr(iStats(btnIndex, 0))
-        Label2.Text = CStr(iStats(btnIndex, 1))
-        Label3.Text = CStr(iStats(btnIndex, 2))
-        Label4.Text = CStr(iStats(btnIndex, 3))
-        Label5.Text = CStr(iStats(btnIndex, 4))
-        Label6.Text = CStr(iStats(btnIndex, 5))
-        Label7.Text = CStr(iStats(btnIndex, 6))
-        Label8.Text = CStr(iStats(btnIndex, 7))
-        Label9.Text = CStr(iStats(btnIndex, 8))
+        Label1.Text = CStr(iStats(btnIndex, tooBig))
+        Label2.Text = CStr(iStats(btnIndex, noSuchName))
+        Label3.Text = CStr(iStats(btnIndex, badValue))
+        Label4.Text = CStr(iStats(btnIndex, onlyRead))
+        Label5.Text = CStr(iStats(btnIndex, genErr))
+        Label6.Text = CStr(iStats(btnIndex, packetsSent))
+        Label7.Text = CStr(iStats(btnIndex, packetsReceived))
+        Label8.Text = CStr(iStats(btnIndex, operations))
+        Label9.Text = CStr(iStats(btnIndex, failures))
 
         PanelCounter = (PanelCounter + 1) Mod 10
         If MyUDPClient IsNot Nothing AndAlso MyUDPClient.Available > 511 Then
@@ -375,14 +375,14 @@ Public Class frmMain
 
         ' A set carries INTEGER, length 1, one byte, so SendValue must be 0 to 255; a get carries
         ' NULL (05 00) and keeps the template's first byte as the PDU tag.
-        If PType = 163 Then
+        If PType = lrSet Then
             newPacketB(j) = 2
             j += 1
             newPacketB(j) = 1
             j += 1
             newPacketB(j) = CType(SendValue(PanelIndex), Byte)
-            newPacketB(0) = 163
-        ElseIf PType = 160 Then
+            newPacketB(0) = lrSet
+        ElseIf PType = lrGet Then
             newPacketB(j) = 5
             j += 1
             newPacketB(j) = 0
@@ -415,9 +415,9 @@ Public Class frmMain
         ' counted as sent.
         Try
             MyUDPClient.Send(newPacketA, UBound(newPacketA) + 1, Options(PanelIndex, 6), CType(Val(Options(PanelIndex, 7)), Integer))
-            iStats(PanelIndex, 5) = (iStats(PanelIndex, 5) + 1) Mod &H100000000
-            If PType = 163 Then
-                iStats(PanelIndex, 7) = (iStats(PanelIndex, 7) + 1) Mod &H100000000
+            iStats(PanelIndex, packetsSent) = (iStats(PanelIndex, packetsSent) + 1) Mod &H100000000
+            If PType = lrSet Then
+                iStats(PanelIndex, operations) = (iStats(PanelIndex, operations) + 1) Mod &H100000000
             End If
         Catch e
         End Try
@@ -540,7 +540,7 @@ Public Class frmMain
                         Next
 
                         ' 162 (0xA2) is the GetResponse tag; anything else is not counted.
-                        If udpReceived(sysBufIndex) <> 162 Then GoTo NoStats
+                        If udpReceived(sysBufIndex) <> lrResponse Then GoTo NoStats
                         sysBufIndex += 1  'Index the PDU
 
                         ' Steps from the PDU length over the length bytes and the request-id tag,
@@ -621,7 +621,7 @@ Public Class frmMain
                             iIndex = -1
                             Dim k As Integer = 0
                             Dim l As Integer = 0
-                            For k = 0 To 9 'Step through all the control panels.
+                            For k = 0 To LastCP 'Step through all the control panels.
                                 For l = 0 To CType(newPacketB(0), Integer)
                                     ' BerOid(k, 0) is the OID length, so matching l = 0 also
                                     ' requires equal lengths.
@@ -658,20 +658,20 @@ Public Class frmMain
                                 ' genErr) go to iStats 0 to 4, shown beside those labels.
                                 Select Case errStatus
                                     Case 1
-                                        iStats(iIndex, 0) = (iStats(iIndex, 0) + 1) Mod &H100000000
+                                        iStats(iIndex, tooBig) = (iStats(iIndex, tooBig) + 1) Mod &H100000000
                                     Case 2
-                                        iStats(iIndex, 1) = (iStats(iIndex, 1) + 1) Mod &H100000000
+                                        iStats(iIndex, noSuchName) = (iStats(iIndex, noSuchName) + 1) Mod &H100000000
                                     Case 3
-                                        iStats(iIndex, 2) = (iStats(iIndex, 2) + 1) Mod &H100000000
+                                        iStats(iIndex, badValue) = (iStats(iIndex, badValue) + 1) Mod &H100000000
                                     Case 4
-                                        iStats(iIndex, 3) = (iStats(iIndex, 3) + 1) Mod &H100000000
+                                        iStats(iIndex, onlyRead) = (iStats(iIndex, onlyRead) + 1) Mod &H100000000
                                     Case 5
-                                        iStats(iIndex, 4) = (iStats(iIndex, 4) + 1) Mod &H100000000
+                                        iStats(iIndex, genErr) = (iStats(iIndex, genErr) + 1) Mod &H100000000
                                 End Select
-                                iStats(iIndex, 6) = (iStats(iIndex, 6) + 1) Mod &H100000000
+                                iStats(iIndex, packetsReceived) = (iStats(iIndex, packetsReceived) + 1) Mod &H100000000
                                 ' Five more polls of this panel without a reply count one failure
                                 ' in Timer1_Tick.
-                                ReceiveTimeout(iIndex) = 5
+                                ReceiveTimeout(iIndex) = RxTimeout
                             End If
                             ' Every path re-arms exactly one receive, here or after NoStats;
                             ' leaving without it would stop all reception.
@@ -688,7 +688,7 @@ Public Class frmMain
 ' packet.
 NoStats:
         If iIndex >= 0 Then
-            iStats(iIndex, 8) = (iStats(iIndex, 8) + 1) Mod &H100000000
+            iStats(iIndex, failures) = (iStats(iIndex, failures) + 1) Mod &H100000000
         End If
         MyUDPClient.BeginReceive(AddressOf UdpHandling, 0)
     End Sub

@@ -210,7 +210,7 @@ Friend Class frmOptionsEdit
                 ' index of the last arc, so this path has arcs 1 to 7.
                 ReDim MibData(0)
                 Call MibData(0).Initialize()
-                MibData(0).mtiSyntax = 6
+                MibData(0).mtiSyntax = synOID
                 MibData(0).mtsName = "fenrovioProducts"
                 MibData(0).mtiOID(0) = 7
                 MibData(0).mtiOID(1) = 43
@@ -220,7 +220,7 @@ Friend Class frmOptionsEdit
                 MibData(0).mtiOID(5) = 1
                 MibData(0).mtiOID(6) = 16557
                 MibData(0).mtiOID(7) = 3
-                MibData(0).mtsAccess = 1
+                MibData(0).mtsAccess = accRead
                 MibData(0).mtsDescription = ""
 
                 FileOpen(1, DlgMib.FileName, OpenMode.Binary, OpenAccess.Read)
@@ -324,43 +324,42 @@ Friend Class frmOptionsEdit
                         ' Flag still marks the first space after the name, so this checks the text
                         ' that directly follows the name.
                         If Mid(MibEntry, Flag + 1, 17) = "OBJECT IDENTIFIER" Then
-                            .mtiSyntax = 6
-                            .mtsAccess = 0
+                            .mtiSyntax = synOID
+                            .mtsAccess = accNone
                         Else
                             ' The first match wins, and the whole entry is searched, description
                             ' included, so a word like INTEGER in the description decides the
-                            ' syntax. Codes 2, 4, 6, 64, 65 and 67 are the SNMP tags for INTEGER,
-                            ' OCTET STRING, OBJECT IDENTIFIER, IpAddress, Counter and TimeTicks.
+                            ' syntax.
                             If InStr(1, MibEntry, "INTEGER", CompareMethod.Text) <> 0 Then
-                                .mtiSyntax = 2
+                                .mtiSyntax = synInt
                             ElseIf InStr(1, MibEntry, "SEQUENCE", CompareMethod.Text) <> 0 Then
-                                .mtiSyntax = 22
+                                .mtiSyntax = synSeq
                             ElseIf InStr(1, MibEntry, "DisplayString", CompareMethod.Text) <> 0 Then
-                                .mtiSyntax = 254
+                                .mtiSyntax = synDstr
                             ElseIf InStr(1, MibEntry, "OCTET STRING", CompareMethod.Text) <> 0 Then
-                                .mtiSyntax = 4
+                                .mtiSyntax = synStr
                             ElseIf InStr(1, MibEntry, "OBJECT IDENTIFIER", CompareMethod.Text) <> 0 Then
-                                .mtiSyntax = 6
+                                .mtiSyntax = synOID
                             ElseIf InStr(1, MibEntry, "TimeTicks", CompareMethod.Text) <> 0 Then
-                                .mtiSyntax = 67
+                                .mtiSyntax = synTime
                             ElseIf InStr(1, MibEntry, "IpAddress", CompareMethod.Text) <> 0 Then
-                                .mtiSyntax = 64
+                                .mtiSyntax = synIP
                             ElseIf InStr(1, MibEntry, "Counter", CompareMethod.Text) <> 0 Then
-                                .mtiSyntax = 65
+                                .mtiSyntax = synCtr
                             ElseIf InStr(1, MibEntry, "PhysAddress", CompareMethod.Text) <> 0 Then
-                                .mtiSyntax = 255
+                                .mtiSyntax = synPhys
                             End If
                             Flag = InStr(1, MibEntry, "ACCESS ", CompareMethod.Text)
                             If Flag <> 0 Then
                                 Flag += 7
                                 If InStr(CInt(Flag), MibEntry, "read-only") <> 0 Then
-                                    .mtsAccess = 1
+                                    .mtsAccess = accRead
                                 ElseIf InStr(CInt(Flag), MibEntry, "read-write") <> 0 Then
-                                    .mtsAccess = 2
+                                    .mtsAccess = accBoth
                                 ElseIf InStr(CInt(Flag), MibEntry, "write-only") <> 0 Then
-                                    .mtsAccess = 3
+                                    .mtsAccess = accWrite
                                 Else
-                                    .mtsAccess = 0
+                                    .mtsAccess = accNone
                                 End If
                             End If
                             Flag = InStr(1, MibEntry, "DESCRIPTION")
@@ -371,14 +370,14 @@ Friend Class frmOptionsEdit
                                 Last = InStr(Flag + 1, MibEntry, Chr(34))
                                 MibData(j).mtsDescription = Mid(MibEntry, Flag + 1, Last - (Flag + 1))
                             End If
-                            If MibData(j).mtiSyntax = 2 Then
+                            If MibData(j).mtiSyntax = synInt Then
                                 Flag = InStr(1, MibEntry, "INTEGER", CompareMethod.Text)
                                 Last = InStr(Flag, MibEntry, "ACCESS")
                                 ' An INTEGER with "{" before ACCESS is enumerated; without ACCESS
                                 ' after it, it is not. The text between the entry's first braces
                                 ' is kept, for example " up(1), down(2) ".
                                 If Last > Flag AndAlso InStr(1, Mid(MibEntry, CType(Flag, Integer), CType(Last - Flag, Integer)), "{") <> 0 Then
-                                    .mtiSyntax = 16
+                                    .mtiSyntax = synEnum
                                     Flag = InStr(1, MibEntry, "{")
                                     Last = InStr(1, MibEntry, "}")
                                     MibData(j).mtsEnum = Mid(MibEntry, Flag + 1, Last - Flag - 1)
@@ -524,7 +523,7 @@ Friend Class frmOptionsEdit
             ' Each row with titles adds "/", its index, its last title index and then the titles,
             ' for example {"A","B"} in row 2 gives "/2,1,A,B". RowTitles needs at least 10
             ' entries.
-            For x = 0 To 9
+            For x = 0 To LastCP
                 If Not IsNothing(RowTitles(x)) Then
                     OutP1 &= "/" & x & "," & UBound(RowTitles(x), 1)
                     For y = 0 To UBound(RowTitles(x), 1)
