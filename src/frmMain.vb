@@ -27,68 +27,59 @@ Public Class frmMain
     Private Sub btnShowCP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         'Shows the control panel for the Button that was clicked,
         'Converts the ASCII based OID from helper table to BER based OID and stores into array.
-        Dim iIndex As Integer
         Dim btnSender As Button = CType(sender, Button)
 
         ' "btnShowCP" is 9 characters, so "btnShowCP10" gives 10 - 1 = 9, the zero-based panel
         ' index.
-        btnIndex = CInt(Val(sender.Name.ToString.Substring(9)) - 1)
+        btnIndex = CInt(Val(btnSender.Name.Substring(9)) - 1)
         ' The OID is re-encoded on every click, so an edited OID takes effect here.
         strOIDtoBER(btnIndex)
 
-        iIndex = btnIndex
-        If IsNothing(PanelInfo(iIndex).ptPanel) = False Then
-            'Test to see if PanelArray(iIndex) is pointing to an Existing Panel
+        If IsNothing(PanelInfo(btnIndex).ptPanel) = False Then
+            'Test to see if PanelInfo(btnIndex) is pointing to an Existing Panel
             'If not then we have not yet created one for this Panel, so create one
-            If PanelInfo(iIndex).ptPanel.IsDisposed = False Then
+            If PanelInfo(btnIndex).ptPanel.IsDisposed = False Then
                 'IsDisposed Returns True if the Form has been closed do this and checking will catch it
-                PanelInfo(iIndex).ptPanel.WindowState = FormWindowState.Normal
-                PanelInfo(iIndex).ptPanel.BringToFront()
+                PanelInfo(btnIndex).ptPanel.WindowState = FormWindowState.Normal
+                PanelInfo(btnIndex).ptPanel.BringToFront()
 
             Else
 
-                PanelInfo(iIndex).ptPanel = New frmCP
-                PanelInfo(iIndex).ptPanel.Name = PanelInfo(iIndex).ptName
-                PanelInfo(iIndex).ptPanel.Text = Options(btnIndex, 1)
+                PanelInfo(btnIndex).ptPanel = New frmCP
+                PanelInfo(btnIndex).ptPanel.Name = PanelInfo(btnIndex).ptName
+                PanelInfo(btnIndex).ptPanel.Text = Options(btnIndex, 1)
                 ' Options 8 and 9 hold top and left and must be numeric.
-                PanelInfo(iIndex).ptPanel.Top = CType(Options(btnIndex, 8), Integer)
-                PanelInfo(iIndex).ptPanel.Left = CType(Options(btnIndex, 9), Integer)
-                PanelInfo(iIndex).ptPanel.Tag = btnIndex
+                PanelInfo(btnIndex).ptPanel.Top = CType(Options(btnIndex, 8), Integer)
+                PanelInfo(btnIndex).ptPanel.Left = CType(Options(btnIndex, 9), Integer)
+                PanelInfo(btnIndex).ptPanel.Tag = btnIndex
                 ' Clears any pending set so a new panel does not send a stale value.
                 SendValue(btnIndex) = 0
-                PanelInfo(iIndex).ptPanel.Show()
+                PanelInfo(btnIndex).ptPanel.Show()
 
             End If
 
         Else
-            PanelInfo(iIndex).ptPanel = New frmCP
-            PanelInfo(iIndex).ptPanel.Name = PanelInfo(iIndex).ptName
-            PanelInfo(iIndex).ptPanel.Text = Options(btnIndex, 1)
-            PanelInfo(iIndex).ptPanel.Top = CType(Options(btnIndex, 8), Integer)
-            PanelInfo(iIndex).ptPanel.Left = CType(Options(btnIndex, 9), Integer)
-            PanelInfo(iIndex).ptPanel.Tag = btnIndex
+            PanelInfo(btnIndex).ptPanel = New frmCP
+            PanelInfo(btnIndex).ptPanel.Name = PanelInfo(btnIndex).ptName
+            PanelInfo(btnIndex).ptPanel.Text = Options(btnIndex, 1)
+            PanelInfo(btnIndex).ptPanel.Top = CType(Options(btnIndex, 8), Integer)
+            PanelInfo(btnIndex).ptPanel.Left = CType(Options(btnIndex, 9), Integer)
+            PanelInfo(btnIndex).ptPanel.Tag = btnIndex
             SendValue(btnIndex) = 0
-            PanelInfo(iIndex).ptPanel.Show()
+            PanelInfo(btnIndex).ptPanel.Show()
         End If
         ' btnIndex also picks which panel's statistics the timer shows and Reset clears.
         Label0.Text = ("Statistics for Panel " & CStr(btnIndex + 1))
     End Sub
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim newMenuItem As MenuItem
         Dim i As Integer
         ContextMenu1 = New ContextMenu()
         'create a context menu and add entries for each object defined in our ini file
         For i = 0 To UBound(Options)
-            newMenuItem = New MenuItem
-            With newMenuItem
-                .Name = CStr(i + 1)
-                .Index = i
-                ' The item kept is the one MenuItems.Add creates; its Index is its position i,
-                ' which ContextMenu1_Click maps back to button i + 1.
-                ContextMenu1.MenuItems.Add(CStr(i + 1), AddressOf ContextMenu1_Click)
-                .Dispose()
-            End With
+            ' Each item's Index is its position i, which ContextMenu1_Click maps back to button
+            ' i + 1.
+            ContextMenu1.MenuItems.Add(CStr(i + 1), AddressOf ContextMenu1_Click)
         Next
         'Init the icon for the message tray
         notifyIcon1 = New System.Windows.Forms.NotifyIcon(Me.components)
@@ -153,15 +144,12 @@ Public Class frmMain
         Next
 
         'Populate the About Menu Item.
-        Dim AboutMenuEntries As ToolStripMenuItem
-        AboutMenuEntries = New ToolStripMenuItem(My.Application.Info.CompanyName)
-        mnuAbout.DropDownItems.Add(AboutMenuEntries)
+        mnuAbout.DropDownItems.Add(My.Application.Info.CompanyName)
         mnuAbout.DropDownItems.Add(My.Application.Info.ProductName)
         mnuAbout.DropDownItems.Add(My.Application.Info.AssemblyName)
         mnuAbout.DropDownItems.Add(My.Application.Info.DirectoryPath)
         mnuAbout.DropDownItems.Add("Version " & CStr(My.Application.Info.Version.Major) & ":" & CStr(My.Application.Info.Version.Minor) & ":" & CStr(My.Application.Info.Version.Revision))
         mnuAbout.DropDownItems.Add("Local IP is  " & sLocalIP)
-        AboutMenuEntries = Nothing
         Me.Height = 150
 
     End Sub
@@ -221,7 +209,7 @@ Public Class frmMain
                 j = CType(RowData(1), Integer)
                 ReDim RowTitles(i)(j)
                 For k = 2 To UBound(RowData)
-                    RowTitles(i)(k - 2) = CType(RowData(k), String)
+                    RowTitles(i)(k - 2) = RowData(k)
                 Next
             Next
         End If
@@ -410,7 +398,7 @@ Public Class frmMain
             newPacketA(i + q) = newPacketB(q)
         Next
 
-        ReDim Preserve newPacketA(CType(newPacketA(3), Integer) + 3)
+        ReDim Preserve newPacketA(newPacketA(3) + 3)
         ' Send failures, including no socket after the port bind failed, are swallowed and not
         ' counted as sent.
         Try
@@ -428,43 +416,43 @@ Public Class frmMain
     ''' written as 0x2B (40 * 1 + 3); the rest go base 128 with the top bit set on every byte but
     ''' the last.
     ''' </summary>
-    Private Sub strOIDtoBER(ByVal PanelIndex)
+    Private Sub strOIDtoBER(ByVal PanelIndex As Integer)
         Dim j As Integer
         Dim i As Byte
         Dim k As Integer
         Dim strOIDBuf() As String
         i = 2
 
-        strOIDBuf = Split(Options(CInt(PanelIndex), 0), ".")
-        BerOid(CInt(PanelIndex), 1) = &H2B
+        strOIDBuf = Split(Options(PanelIndex, 0), ".")
+        BerOid(PanelIndex, 1) = &H2B
         For j = 2 To UBound(strOIDBuf)
             k = CInt(Val(strOIDBuf(j)))
             Select Case k
                 ' Example: 20000 gives 81 9C 20 (1 * 16384 + 28 * 128 + 32). Only components from
                 ' 0 to 32767 have a case.
                 Case 16384 To &H7FFF '32767
-                    BerOid(CInt(PanelIndex), i) = CType(k \ &H4000 + &H80, Byte)
+                    BerOid(PanelIndex, i) = CType(k \ &H4000 + &H80, Byte)
                     k = k Mod &H4000
                     i += 1
-                    BerOid(CInt(PanelIndex), i) = CType(k \ &H80 + &H80, Byte)
+                    BerOid(PanelIndex, i) = CType(k \ &H80 + &H80, Byte)
                     k = k Mod &H80
                     i += 1
-                    BerOid(CInt(PanelIndex), i) = CType(k, Byte)
+                    BerOid(PanelIndex, i) = CType(k, Byte)
                 ' Example: 300 gives 82 2C.
                 Case &H80 To &H3FFF '16383
-                    BerOid(CInt(PanelIndex), i) = CType(k \ &H80 + &H80, Byte)
+                    BerOid(PanelIndex, i) = CType(k \ &H80 + &H80, Byte)
                     k = k Mod &H80
                     i += 1
-                    BerOid(CInt(PanelIndex), i) = CType(k, Byte)
+                    BerOid(PanelIndex, i) = CType(k, Byte)
                 Case &H0 To &H7F '127
-                    BerOid(CInt(PanelIndex), i) = CType(k, Byte)
+                    BerOid(PanelIndex, i) = CType(k, Byte)
             End Select
             i += 1
         Next
         ' i counts bytes 1 to i, so it doubles as the BER length, including the 0 sub-identifier
         ' added last. Example: "1.3.6.1.4" gives 05 2B 06 01 04 00.
-        BerOid(CInt(PanelIndex), 0) = i
-        BerOid(CInt(PanelIndex), i) = &H0
+        BerOid(PanelIndex, 0) = i
+        BerOid(PanelIndex, i) = &H0
     End Sub
 
     Public Sub UdpHandling(ByVal Result As System.IAsyncResult)
@@ -520,7 +508,7 @@ Public Class frmMain
                         'Called at the 03 index of newPacket and loads the value of ASCII <index>
                         Select Case udpReceived(sysBufIndex + 1)
                             Case &H30 To &H39 '48 To 57
-                                sBufHost = CType(Chr(udpReceived(sysBufIndex + 1)), String)
+                                sBufHost = Chr(udpReceived(sysBufIndex + 1))
                             Case &H41, &H61 '"A", "a"
                                 sBufHost = "10"
                             Case &H42, &H62 '"B", "b"
@@ -535,7 +523,7 @@ Public Class frmMain
 
                         ' Takes length - 2 characters, dropping the host char and '@'.
                         For LmU = 0 To udpReceived(sysBufIndex - 3) - 3
-                            sBufCom = sBufCom & CType(Chr(udpReceived(sysBufIndex)), String)
+                            sBufCom = sBufCom & Chr(udpReceived(sysBufIndex))
                             sysBufIndex += 1
                         Next
 
@@ -599,16 +587,16 @@ Public Class frmMain
                         End Select
 
 
-                        If sysBufIndex + CType(udpReceived(sysBufIndex), Integer) > UBound(udpReceived) Then GoTo NoStats
+                        If sysBufIndex + udpReceived(sysBufIndex) > UBound(udpReceived) Then GoTo NoStats
                         ReDim newPacketB(udpReceived(sysBufIndex))
                         ' Copies the length byte and all but the last content byte.
                         ' newPacketB(len) stays 0, the same as the trailing 0x00 strOIDtoBER
                         ' writes, so the comparison below runs over l = 0 to len on both arrays.
-                        Array.Copy(udpReceived, sysBufIndex, newPacketB, 0, CType(udpReceived(sysBufIndex), Integer))
+                        Array.Copy(udpReceived, sysBufIndex, newPacketB, 0, udpReceived(sysBufIndex))
                         'The Above will copy the content of oldbuffer BEGINNING With udpReceived(sysBufIndex), into newPacketB(0)
                         'For the length of bytes specified by OldBuffer(sysbufIndex)  (Bytes = data length + 1).
 
-                        sysBufIndex = sysBufIndex + CType(udpReceived(sysBufIndex), Integer)
+                        sysBufIndex = sysBufIndex + udpReceived(sysBufIndex)
 
                         sysBufIndex = sysBufIndex + 1
                         ' Only INTEGER values (tag 2) of 1 to 4 bytes update a panel; other types
@@ -616,20 +604,20 @@ Public Class frmMain
                         If udpReceived(sysBufIndex) = 2 Then
                             sysBufIndex += 1
                             If sysBufIndex > Short.MaxValue OrElse udpReceived(sysBufIndex) < 1 OrElse udpReceived(sysBufIndex) > 4 _
-                                OrElse sysBufIndex + CType(udpReceived(sysBufIndex), Integer) > UBound(udpReceived) Then GoTo NoStats
+                                OrElse sysBufIndex + udpReceived(sysBufIndex) > UBound(udpReceived) Then GoTo NoStats
                             sdresult = BERtoSInt(CType(sysBufIndex, Short), udpReceived)
                             iIndex = -1
                             Dim k As Integer = 0
                             Dim l As Integer = 0
                             For k = 0 To LastCP 'Step through all the control panels.
-                                For l = 0 To CType(newPacketB(0), Integer)
+                                For l = 0 To newPacketB(0)
                                     ' BerOid(k, 0) is the OID length, so matching l = 0 also
                                     ' requires equal lengths.
                                     If newPacketB(l) <> BerOid(k, l) Then
                                         Exit For
                                     End If
                                 Next
-                                If l = CType(newPacketB(0), Integer) + 1 Then
+                                If l = newPacketB(0) + 1 Then
                                     ' Host number, sender IP and community must all equal the
                                     ' panel's options; the first matching panel wins.
                                     If sBufHost = Options(k, 4) AndAlso hostIP = Options(k, 6) AndAlso sBufCom = Options(k, 5) Then

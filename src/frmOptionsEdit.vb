@@ -7,7 +7,6 @@ Friend Class frmOptionsEdit
         Me.dgvOptions.EnableHeadersVisualStyles = False
         Dim i As Integer
         Dim j As Integer
-        Dim k As Integer
         With Me.dgvOptions.ColumnHeadersDefaultCellStyle
             .BackColor = System.Drawing.Color.Navy
             .ForeColor = System.Drawing.Color.White
@@ -81,8 +80,6 @@ Friend Class frmOptionsEdit
         Saved = False
     End Sub
     Private Sub dgvOptions_CellValidated(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvOptions.CellValidated, dgvOptions.CellEndEdit
-        Dim i As Short
-        i = 0
         ' Nothing becomes "", so later ToString and Len calls on this cell see a string.
         If Me.dgvOptions.Item(e.ColumnIndex, e.RowIndex).Value Is Nothing Then Me.dgvOptions.Item(e.ColumnIndex, e.RowIndex).Value = ""
         ' Defaults are filled only once the row has an Object ID. Row index 0 gets the title
@@ -104,9 +101,6 @@ Friend Class frmOptionsEdit
     End Sub
     Private Sub dgvOptions_CellValidating(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellValidatingEventArgs) Handles dgvOptions.CellValidating
         Dim i As Integer
-        i = 0
-        Dim j As Integer
-        j = 0
         If e.ColumnIndex = 0 Then
             If Len(e.FormattedValue) > 0 Then
                 If Not e.FormattedValue.ToString.StartsWith("1.3.6.1.4.1.16557.3.") Then
@@ -256,7 +250,7 @@ Friend Class frmOptionsEdit
                 Start = InStr(1, MIBout, "IMPORTS")
                 If Start <> 0 Then
                     Finish = InStr(Start, MIBout, ";")
-                    Mid(MIBout, CType(Start, Integer), (Finish - Start) + 1) = Space((Finish - Start) + 1)
+                    Mid(MIBout, Start, (Finish - Start) + 1) = Space((Finish - Start) + 1)
                 End If
                 Flag = 0
                 MibLine = 0
@@ -282,7 +276,7 @@ Friend Class frmOptionsEdit
                     Call MibData(j).Initialize()
                 Next j
                 For j = 1 + Offset To MibLine + Offset
-                    MibEntry = Mid(MIBout, MibPos(j - Offset).otiStart, CType(MibPos(j - Offset).otiFinish - MibPos(j - Offset).otiStart, Integer))
+                    MibEntry = Mid(MIBout, MibPos(j - Offset).otiStart, MibPos(j - Offset).otiFinish - MibPos(j - Offset).otiStart)
                     Flag = InStr(1, MibEntry, " ")
                     MibData(j).mtsName = Mid(MibEntry, 1, Flag - 1)
                     ' The parent is the word after the last "{", and the child's number follows
@@ -352,11 +346,11 @@ Friend Class frmOptionsEdit
                             Flag = InStr(1, MibEntry, "ACCESS ", CompareMethod.Text)
                             If Flag <> 0 Then
                                 Flag += 7
-                                If InStr(CInt(Flag), MibEntry, "read-only") <> 0 Then
+                                If InStr(Flag, MibEntry, "read-only") <> 0 Then
                                     .mtsAccess = accRead
-                                ElseIf InStr(CInt(Flag), MibEntry, "read-write") <> 0 Then
+                                ElseIf InStr(Flag, MibEntry, "read-write") <> 0 Then
                                     .mtsAccess = accBoth
-                                ElseIf InStr(CInt(Flag), MibEntry, "write-only") <> 0 Then
+                                ElseIf InStr(Flag, MibEntry, "write-only") <> 0 Then
                                     .mtsAccess = accWrite
                                 Else
                                     .mtsAccess = accNone
@@ -376,7 +370,7 @@ Friend Class frmOptionsEdit
                                 ' An INTEGER with "{" before ACCESS is enumerated; without ACCESS
                                 ' after it, it is not. The text between the entry's first braces
                                 ' is kept, for example " up(1), down(2) ".
-                                If Last > Flag AndAlso InStr(1, Mid(MibEntry, CType(Flag, Integer), CType(Last - Flag, Integer)), "{") <> 0 Then
+                                If Last > Flag AndAlso InStr(1, Mid(MibEntry, Flag, Last - Flag), "{") <> 0 Then
                                     .mtiSyntax = synEnum
                                     Flag = InStr(1, MibEntry, "{")
                                     Last = InStr(1, MibEntry, "}")
@@ -467,7 +461,7 @@ Friend Class frmOptionsEdit
             If Len(Me.dgvOptions.Item(0, i).Value) <> 0 Then Exit For
         Next i
         If i = Me.dgvOptions.Rows.Count Then
-            i = MsgBox("The list is empty, so the save will not take place", MsgBoxStyle.Information, "Empty List")
+            MsgBox("The list is empty, so the save will not take place", MsgBoxStyle.Information, "Empty List")
             Saved = False
             Exit Sub
         Else
@@ -484,7 +478,7 @@ Friend Class frmOptionsEdit
             Next i
             If i <> Me.dgvOptions.Rows.Count Then
                 Me.dgvOptions.Rows(i).Cells(k).Selected = True
-                i = MsgBox("Panel " & i + 1 & " " & Me.dgvOptions.Columns(k).HeaderText & " needs a value", MsgBoxStyle.Information, "Empty List")
+                MsgBox("Panel " & i + 1 & " " & Me.dgvOptions.Columns(k).HeaderText & " needs a value", MsgBoxStyle.Information, "Empty List")
                 Saved = False
                 Exit Sub
             End If

@@ -78,7 +78,6 @@ Public Class frmShowMibs2
         End With
 
         lvwMibs.BeginUpdate()                                           ' set to skip refreshing until EndUpdate executed
-        i = 0
         ' MibData(0) is never listed, so list position p holds MibData(p + 1); DoubleClick depends
         ' on this.
         For i = 1 To UBound(MibData)
@@ -87,8 +86,8 @@ Public Class frmShowMibs2
             ' "1.3" prefix. Example: mtiOID(0) = 4 with elements 2 to 4 of 6, 1, 4 gives
             ' "1.3.6.1.4". A value below 2 leaves just "1.3".
             OID = "1.3"
-            For j = 2 To CInt(MibData(i).mtiOID(0))
-                OID &= "." & CInt(MibData(i).mtiOID(j))
+            For j = 2 To MibData(i).mtiOID(0)
+                OID &= "." & MibData(i).mtiOID(j)
             Next
 
 
