@@ -118,7 +118,8 @@ Module GlobalThings
     ' x operations = 7
     ' x failures = 8
 
-    'the terminating OID, put in for a specific reason
+    ' SendPacket's templates: the message header (bUdpPa) and the PDU (bUdpPb), each with its byte
+    ' count in element 0.
     Public bUdpPa() As Byte = {&H8, &H30, &H82, 0, &H0, &H2, &H1, &H0, &H4}
     Public bUdpPb() As Byte = {&H16, lrGet, &H82, 0, 25, 2, 1, 7, 2, 1, 0, 2, 1, 0, 48, 130, 0, 16, 48, 130, 0, 12, 6}
 

@@ -9,7 +9,7 @@ Public Class frmCP
     Private Sub ListBox1_ControlRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.ControlEventArgs) Handles ListBox1.ControlRemoved
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmCP_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim i As Integer
         AddHandler Me.ListBox1.DrawItem, AddressOf Me.DrawItemHandler
         AddHandler Me.ListBox1.MeasureItem, AddressOf Me.MeasureItemHandler
@@ -51,14 +51,14 @@ Public Class frmCP
     Private Sub DrawItemHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawItemEventArgs)
         Dim c As Drawing.Color
         Dim b As Brush
-        Dim yelpen As Pen
+        Dim BorderPen As Pen
         Dim TextFont As Font
         Dim TextBrush As Brush
 
         c = Color.White
 
 
-        yelpen = New Pen(Color.Blue, 1)
+        BorderPen = New Pen(Color.Blue, 1)
 
         ' The active choice stays green even while it is selected.
         If (Me.CurrentGreen = e.Index) Then 'Currently Selected Value
@@ -77,21 +77,21 @@ Public Class frmCP
         TextBrush = New SolidBrush(Color.CornflowerBlue)
         e.Graphics.DrawString(RowTitles(CInt(Me.Tag))(e.Index), TextFont, TextBrush, e.Bounds.Left + 8, e.Bounds.Top + 8)
         'Draw Corners
-        e.Graphics.DrawArc(yelpen, e.Bounds.Left + 2, e.Bounds.Top + 2, 10, 10, 180, 90)  'Top Left
-        e.Graphics.DrawArc(yelpen, e.Bounds.Right - 12, e.Bounds.Top + 2, 10, 10, 270, 90) 'Top Right
-        e.Graphics.DrawArc(yelpen, e.Bounds.Left + 2, e.Bounds.Bottom - 12, 10, 10, 90, 90) 'Bottom Left
-        e.Graphics.DrawArc(yelpen, e.Bounds.Right - 12, e.Bounds.Bottom - 12, 10, 10, 0, 90) 'Bottom Right
+        e.Graphics.DrawArc(BorderPen, e.Bounds.Left + 2, e.Bounds.Top + 2, 10, 10, 180, 90)  'Top Left
+        e.Graphics.DrawArc(BorderPen, e.Bounds.Right - 12, e.Bounds.Top + 2, 10, 10, 270, 90) 'Top Right
+        e.Graphics.DrawArc(BorderPen, e.Bounds.Left + 2, e.Bounds.Bottom - 12, 10, 10, 90, 90) 'Bottom Left
+        e.Graphics.DrawArc(BorderPen, e.Bounds.Right - 12, e.Bounds.Bottom - 12, 10, 10, 0, 90) 'Bottom Right
         'Draw Edges
-        e.Graphics.DrawLine(yelpen, e.Bounds.Left + 7, e.Bounds.Top + 2, e.Bounds.Right - 7, e.Bounds.Top + 2) 'Top
-        e.Graphics.DrawLine(yelpen, e.Bounds.Left + 7, e.Bounds.Bottom - 2, e.Bounds.Right - 7, e.Bounds.Bottom - 2) 'Bottom
-        e.Graphics.DrawLine(yelpen, e.Bounds.Left + 2, e.Bounds.Top + 7, e.Bounds.Left + 2, e.Bounds.Bottom - 7) 'Left
-        e.Graphics.DrawLine(yelpen, e.Bounds.Right - 2, e.Bounds.Top + 7, e.Bounds.Right - 2, e.Bounds.Bottom - 7) 'Right
+        e.Graphics.DrawLine(BorderPen, e.Bounds.Left + 7, e.Bounds.Top + 2, e.Bounds.Right - 7, e.Bounds.Top + 2) 'Top
+        e.Graphics.DrawLine(BorderPen, e.Bounds.Left + 7, e.Bounds.Bottom - 2, e.Bounds.Right - 7, e.Bounds.Bottom - 2) 'Bottom
+        e.Graphics.DrawLine(BorderPen, e.Bounds.Left + 2, e.Bounds.Top + 7, e.Bounds.Left + 2, e.Bounds.Bottom - 7) 'Left
+        e.Graphics.DrawLine(BorderPen, e.Bounds.Right - 2, e.Bounds.Top + 7, e.Bounds.Right - 2, e.Bounds.Bottom - 7) 'Right
 
 
         b.Dispose()
         b = Nothing
-        yelpen.Dispose()
-        yelpen = Nothing
+        BorderPen.Dispose()
+        BorderPen = Nothing
         TextFont.Dispose()
         TextBrush.Dispose()
 

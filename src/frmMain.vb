@@ -476,12 +476,12 @@ Public Class frmMain
 
         Dim sBufHost As String = ""
         Dim sBufCom As String = ""
-        Dim newPacketB() As Byte
+        Dim ReceivedOid() As Byte
         Dim sysBufIndex As Integer = 4
         Dim reqID As UInt32 = 0
         Dim errStatus As Integer = 0
         Dim errIndex As Integer = 0
-        Dim LmU As Integer
+        Dim CharIndex As Integer
         Dim sdresult As Integer = 0
         Dim hostIP As String = RemoteEndPoint.Address.ToString
         Dim iIndex As Integer = -1 'Used to determine if a sysname matches.
@@ -522,7 +522,7 @@ Public Class frmMain
                         sysBufIndex = sysBufIndex + 3   'Index the sysname
 
                         ' Takes length - 2 characters, dropping the host char and '@'.
-                        For LmU = 0 To udpReceived(sysBufIndex - 3) - 3
+                        For CharIndex = 0 To udpReceived(sysBufIndex - 3) - 3
                             sBufCom = sBufCom & Chr(udpReceived(sysBufIndex))
                             sysBufIndex += 1
                         Next
@@ -588,13 +588,13 @@ Public Class frmMain
 
 
                         If sysBufIndex + udpReceived(sysBufIndex) > UBound(udpReceived) Then GoTo NoStats
-                        ReDim newPacketB(udpReceived(sysBufIndex))
+                        ReDim ReceivedOid(udpReceived(sysBufIndex))
                         ' Copies the length byte and all but the last content byte.
-                        ' newPacketB(len) stays 0, the same as the trailing 0x00 strOIDtoBER
+                        ' ReceivedOid(len) stays 0, the same as the trailing 0x00 strOIDtoBER
                         ' writes, so the comparison below runs over l = 0 to len on both arrays.
-                        Array.Copy(udpReceived, sysBufIndex, newPacketB, 0, udpReceived(sysBufIndex))
-                        'The Above will copy the content of oldbuffer BEGINNING With udpReceived(sysBufIndex), into newPacketB(0)
-                        'For the length of bytes specified by OldBuffer(sysbufIndex)  (Bytes = data length + 1).
+                        Array.Copy(udpReceived, sysBufIndex, ReceivedOid, 0, udpReceived(sysBufIndex))
+                        'The Above will copy the content of udpReceived BEGINNING With udpReceived(sysBufIndex), into ReceivedOid(0)
+                        'For the length of bytes specified by udpReceived(sysBufIndex).
 
                         sysBufIndex = sysBufIndex + udpReceived(sysBufIndex)
 
@@ -610,14 +610,14 @@ Public Class frmMain
                             Dim k As Integer = 0
                             Dim l As Integer = 0
                             For k = 0 To LastCP 'Step through all the control panels.
-                                For l = 0 To newPacketB(0)
+                                For l = 0 To ReceivedOid(0)
                                     ' BerOid(k, 0) is the OID length, so matching l = 0 also
                                     ' requires equal lengths.
-                                    If newPacketB(l) <> BerOid(k, l) Then
+                                    If ReceivedOid(l) <> BerOid(k, l) Then
                                         Exit For
                                     End If
                                 Next
-                                If l = newPacketB(0) + 1 Then
+                                If l = ReceivedOid(0) + 1 Then
                                     ' Host number, sender IP and community must all equal the
                                     ' panel's options; the first matching panel wins.
                                     If sBufHost = Options(k, 4) AndAlso hostIP = Options(k, 6) AndAlso sBufCom = Options(k, 5) Then

@@ -2,7 +2,7 @@ Friend Class frmOptionsEdit
     Inherits System.Windows.Forms.Form
     Private Edited As Boolean
     Private Saved As Boolean
-    Private Sub frmOptions_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+    Private Sub frmOptionsEdit_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Me.dgvOptions.ColumnCount = 10
         Me.dgvOptions.EnableHeadersVisualStyles = False
         Dim i As Integer
@@ -108,12 +108,12 @@ Friend Class frmOptionsEdit
                     ' Every dot-separated part must be from 1 to 65535. An empty part, such as one
                     ' left by a trailing dot, reads as 0 and is rejected. i passes UBound only
                     ' when no part failed.
-                    Dim STgg() As String = Split(CStr(e.FormattedValue), ".")
-                    For i = 0 To UBound(STgg)
-                        If Val(STgg(i)) > 65535 Or _
-                                  Val(STgg(i)) = 0 Then Exit For
+                    Dim OidParts() As String = Split(CStr(e.FormattedValue), ".")
+                    For i = 0 To UBound(OidParts)
+                        If Val(OidParts(i)) > 65535 Or _
+                                  Val(OidParts(i)) = 0 Then Exit For
                     Next i
-                    If i = UBound(STgg) + 1 Then
+                    If i = UBound(OidParts) + 1 Then
                         Exit Sub
                     End If
                 End If
@@ -164,7 +164,7 @@ Friend Class frmOptionsEdit
     Private Sub dgvOptions_CellValueChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvOptions.CellValueChanged
         Edited = True
     End Sub
-    Private Sub dgvOptions_MouseClick1(ByVal sender As Object, _
+    Private Sub dgvOptions_MouseClick(ByVal sender As Object, _
                                   ByVal e As System.Windows.Forms.MouseEventArgs) Handles dgvOptions.MouseClick
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Dim hti As System.Windows.Forms.DataGridView.HitTestInfo = dgvOptions.HitTest(e.X, e.Y)
@@ -405,14 +405,14 @@ Friend Class frmOptionsEdit
                 My.Forms.frmShowMibs2.Dispose()
             ElseIf hti.ColumnIndex = 2 Then
                 Dim Selected As Int32
-                Dim i As DialogResult
+                Dim msg As DialogResult
                 Selected = hti.RowIndex
                 ' OptionsIndex reports the selected cell's row, so this row is selected before the
                 ' dialog opens.
                 dgvOptions.CurrentCell = dgvOptions.Item(hti.ColumnIndex, Selected)
-                i = frmRowNames.ShowDialog
+                msg = frmRowNames.ShowDialog
                 ' Writing the count into column 2 below also raises CellValueChanged.
-                If i = DialogResult.Yes Then Edited = True
+                If msg = DialogResult.Yes Then Edited = True
                 If IsNothing(RowTitles(Selected)) Then
                     Me.dgvOptions(2, Selected).Value = ""
                 Else
