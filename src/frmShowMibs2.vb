@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class frmShowMibs2
 
-    Private Sub frmShowMibs_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub frmShowMibs2_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
 
         Dim i As Integer
         Dim cX1 As Windows.Forms.ColumnHeader
