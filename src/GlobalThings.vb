@@ -44,7 +44,7 @@ Module GlobalThings
         Public mtiOID() As Short                                ' object id
         Public mtsName As String
         Public mtiSyntax As Short                               ' Syntax
-        Public mtsAccess As Short                               ' read/write
+        Public mtiAccess As Short                               ' read/write
         Public mtsDescription As String                         ' description from mib file
         Public mtsEnum As String 'list of ennumerations
         ''' <summary>

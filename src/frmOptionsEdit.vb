@@ -214,7 +214,7 @@ Friend Class frmOptionsEdit
                 MibData(0).mtiOID(5) = 1
                 MibData(0).mtiOID(6) = 16557
                 MibData(0).mtiOID(7) = 3
-                MibData(0).mtsAccess = accRead
+                MibData(0).mtiAccess = accRead
                 MibData(0).mtsDescription = ""
 
                 FileOpen(1, DlgMib.FileName, OpenMode.Binary, OpenAccess.Read)
@@ -319,7 +319,7 @@ Friend Class frmOptionsEdit
                         ' that directly follows the name.
                         If Mid(MibEntry, Flag + 1, 17) = "OBJECT IDENTIFIER" Then
                             .mtiSyntax = synOID
-                            .mtsAccess = accNone
+                            .mtiAccess = accNone
                         Else
                             ' The first match wins, and the whole entry is searched, description
                             ' included, so a word like INTEGER in the description decides the
@@ -347,13 +347,13 @@ Friend Class frmOptionsEdit
                             If Flag <> 0 Then
                                 Flag += 7
                                 If InStr(Flag, MibEntry, "read-only") <> 0 Then
-                                    .mtsAccess = accRead
+                                    .mtiAccess = accRead
                                 ElseIf InStr(Flag, MibEntry, "read-write") <> 0 Then
-                                    .mtsAccess = accBoth
+                                    .mtiAccess = accBoth
                                 ElseIf InStr(Flag, MibEntry, "write-only") <> 0 Then
-                                    .mtsAccess = accWrite
+                                    .mtiAccess = accWrite
                                 Else
-                                    .mtsAccess = accNone
+                                    .mtiAccess = accNone
                                 End If
                             End If
                             Flag = InStr(1, MibEntry, "DESCRIPTION")

@@ -120,7 +120,7 @@ Public Class frmShowMibs2
             End Select
 
             ' decode access
-            Select Case MibData(i).mtsAccess
+            Select Case MibData(i).mtiAccess
                 Case accNone
                     Access = "None"
                 Case accRead
@@ -144,7 +144,7 @@ Public Class frmShowMibs2
 
             ' Grey marks entries DoubleClick will reject; this test is the negation of the one
             ' there and the two must change together.
-            If (MibData(i).mtiSyntax <> synEnum And MibData(i).mtiSyntax <> synInt) Or MibData(i).mtsAccess <> accBoth Then x.ForeColor = Color.Gray
+            If (MibData(i).mtiSyntax <> synEnum And MibData(i).mtiSyntax <> synInt) Or MibData(i).mtiAccess <> accBoth Then x.ForeColor = Color.Gray
             lvwMibs.Items.Add(x)
 
         Next i
@@ -163,7 +163,7 @@ Public Class frmShowMibs2
 
         ' Setting DialogResult closes the form when it was shown modally; any other entry is
         ' ignored.
-        If (MibData(z).mtiSyntax = synEnum Or MibData(z).mtiSyntax = synInt) And MibData(z).mtsAccess = accBoth Then Me.DialogResult = Windows.Forms.DialogResult.OK
+        If (MibData(z).mtiSyntax = synEnum Or MibData(z).mtiSyntax = synInt) And MibData(z).mtiAccess = accBoth Then Me.DialogResult = Windows.Forms.DialogResult.OK
 
     End Sub
 
