@@ -606,7 +606,6 @@ Public Class frmMain
                             If sysBufIndex > Short.MaxValue OrElse udpReceived(sysBufIndex) < 1 OrElse udpReceived(sysBufIndex) > 4 _
                                 OrElse sysBufIndex + udpReceived(sysBufIndex) > UBound(udpReceived) Then GoTo NoStats
                             sdresult = BERtoSInt(CType(sysBufIndex, Short), udpReceived)
-                            iIndex = -1
                             Dim k As Integer = 0
                             Dim l As Integer = 0
                             For k = 0 To LastCP 'Step through all the control panels.
